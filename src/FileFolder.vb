@@ -603,6 +603,9 @@ Public Class FileFolder
         Friend Const SHGFI_SHELLICONSIZE = &H4
         Friend Const SHGFI_PIDL = &H8
         Friend Const SHGFI_USEFILEATTRIBUTES = &H10
+        Friend Enum IconSizes
+            SMALLICON = SHGFI_SMALLICON
+        End Enum
 
         ' Equates for SHGetFileInfo (ImageList) functions
         Friend Const ILD_NORMAL = &H0

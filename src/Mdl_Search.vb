@@ -518,7 +518,7 @@ Module Mdl_Search
         End If
 
         ''検索文字列ポイントの初期化
-        IntLcl_SearchPoint = 0
+        IntLcl_SearchPoint = IntVal_SearchStartPoint
         ''今回見つけたポイントの初期化
         IntLcl_MatchPoint = 0
         ''発見フラグの初期化
@@ -533,9 +533,9 @@ Module Mdl_Search
 
           IntLcl_KariStartPoint = 0
           IntLcl_OldSearchPoint = IntLcl_SearchPoint
-          ' Because SearchPoint grows every pass, this is where a pattern that never fully matched
-          ' ends, leaving the result False.
-          If IntLcl_SearchPoint > StrLcl_SplitString.Length - 1 Then Exit While
+          ' Because SearchPoint grows every pass, it moves past the source's last position, and
+          ' this is where a pattern that never fully matched ends, leaving the result False.
+          If IntLcl_SearchPoint > IntLcl_SourceLength - 1 Then Exit While
           ' One pass tries every token in order from SearchPoint. Literals are found with IndexOf
           ' from the current position, so text before a literal is skipped even without a "*", and
           ' nothing requires the last token to reach the end of the source. Example: with source
@@ -595,6 +595,8 @@ Module Mdl_Search
           If BlnLcl_SearchAnyChar = True Then
             ''すべての条件を満たしているた場合
             BlnRet_Find = True
+            IntRef_StartPoint = IntLcl_KariStartPoint
+            IntRef_EndPoint = IntLcl_MatchPoint
             ' Only a pass that kept BlnLcl_SearchAnyChar True, meaning every token succeeded, sets
             ' the True result.
             Exit While

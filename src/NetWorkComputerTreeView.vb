@@ -1,4 +1,4 @@
-Imports FileFolder
+Imports NetWorkComputerTreeView.FileFolder
 
 Public Class NetWorkComputerTreeView
     Private Cls_NetWorkIcon(1) As Icon
@@ -98,7 +98,7 @@ Public Class NetWorkComputerTreeView
                             ' Runs each pass, also when the lookup or Add failed, so the handle
                             ' from this lookup is released before the next.
                             hIcon = Cls_FileFolderIcon.GethIcon ' 必須
-                            Cls_FileFolderIcon.CYRIBEXDestroyIcon(hIcon) ' 必須
+                            Cls_FileFolderIcon.NSDDestroyIcon(hIcon) ' 必須
                         End Try
                     Next
                 Catch ex As Exception
