@@ -806,9 +806,9 @@ Public Class FileFolder
 
                         shfi = New SHFILEINFO()
 
-                        ' SHGFI_SMALLICON is set, so the shell returns the small icon together
+                        ' SHGFI_LARGEICON is set, so the shell returns the large icon together
                         ' with the type name.
-                        uFlags_SHGFI = SHGFI_SMALLICON Or SHGFI_ICON Or SHGFI_TYPENAME Or IntVal_GetIconInfo
+                        uFlags_SHGFI = SHGFI_LARGEICON Or SHGFI_ICON Or SHGFI_TYPENAME Or IntVal_GetIconInfo
                         hImgSmall = SHGetFileInfo(StrVal_FullPath, _
                                                   0, _
                                                   shfi, _
@@ -840,7 +840,7 @@ Public Class FileFolder
                                 ' ここはどのアイコンというわけでもなく手続き上に存在する取得
                                 Dim shfi2 As SHFILEINFO
                                 ' When the first call succeeds but brings no icon, the shell is
-                                ' asked again with only SHGFI_ICON and SHGFI_SMALLICON, dropping
+                                ' asked again with only SHGFI_ICON and SHGFI_LARGEICON, dropping
                                 ' the type name and any caller flags. myIcon was already released
                                 ' above, so if this second call also yields no icon, Nothing is
                                 ' returned.
@@ -848,7 +848,7 @@ Public Class FileFolder
                                 Dim hImgSmall2 As IntPtr
 
                                 shfi2 = New SHFILEINFO()   '※クラスの場合
-                                uFlags_SHGFI2 = SHGFI_ICON Or SHGFI_SMALLICON
+                                uFlags_SHGFI2 = SHGFI_ICON Or SHGFI_LARGEICON
                                 hImgSmall2 = SHGetFileInfo(StrVal_FullPath, _
                                                             0, _
                                                             shfi2, _
@@ -1123,8 +1123,8 @@ Public Class FileFolder
                                 Dim hImgSmall2 As IntPtr
 
                                 shfi2 = New SHFILEINFO()
-                                uFlags_SHGFI2 = SHGFI_ICON Or SHGFI_SMALLICON
-                                hImgSmall2 = SHGetFileInfo(CStr(CInt(pidl)), _
+                                uFlags_SHGFI2 = SHGFI_PIDL Or SHGFI_ICON Or SHGFI_SMALLICON
+                                hImgSmall2 = SHGetFileInfoIntPath(pidl, _
                                                            0, _
                                                            shfi2, _
                                                            System.Runtime.InteropServices.Marshal.SizeOf(shfi2), _
@@ -1224,8 +1224,8 @@ Public Class FileFolder
                                 Dim hImgSmall2 As IntPtr
 
                                 shfi2 = New SHFILEINFO()
-                                uFlags_SHGFI2 = SHGFI_ICON Or SHGFI_SMALLICON
-                                hImgSmall2 = SHGetFileInfo(CStr(CInt(pidl)), _
+                                uFlags_SHGFI2 = SHGFI_PIDL Or SHGFI_ICON
+                                hImgSmall2 = SHGetFileInfoIntPath(pidl, _
                                                            0, _
                                                            shfi2, _
                                                            System.Runtime.InteropServices.Marshal.SizeOf(shfi2), _
@@ -1457,9 +1457,9 @@ Public Class FileFolder
         '* シェル提供フォルダパスをを取得する
         '********************************************************************************
         Friend Function GetSpecialFolderPath(ByVal CSIDLVal_SpecialFolderNo As CSIDL) As String
-            ' The result is preset to 260 null characters. That preset is what comes back if
+            ' The result is preset to "". That preset is what comes back if
             ' GetShellFolderPath throws, for example when NSDFFG.dll cannot be loaded.
-            Dim StrWork As String = (New String(ControlChars.NullChar, MAX_PATH))
+            Dim StrWork As String = ""
 
             Try
                 Dim IntResult As Integer
@@ -1575,7 +1575,7 @@ Public Class FileFolder
 
                 Else
                     Str_File = ""
-                    
+                    ObjCls_Link = Nothing
                 End If
 
                
@@ -1589,8 +1589,8 @@ Public Class FileFolder
             Dim StrWork As String = ""
 
             Try
-                If ObjCls_Shell Is Nothing = False Then
-                    StrWork = ObjCls_Shell.ToString
+                If ObjCls_Link Is Nothing = False Then
+                    StrWork = System.IO.Path.GetFileNameWithoutExtension(Str_File)
                 End If
 
             Catch ex As Exception

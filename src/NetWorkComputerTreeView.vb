@@ -139,17 +139,17 @@ Public Class NetWorkComputerTreeView
             End If
             If (Cls_NetWorkIcon Is Nothing = False) Then
                 For Each Icon As Icon In Cls_NetWorkIcon
-                    Icon.Dispose()
+                    If (Icon Is Nothing = False) Then Icon.Dispose()
                     Icon = Nothing
                 Next
                 Cls_NetWorkIcon = Nothing
             End If
             If (Cls_MyComputerIcon Is Nothing = False) Then
                 For Each Icon As Icon In Cls_MyComputerIcon
-                    Icon.Dispose()
+                    If (Icon Is Nothing = False) Then Icon.Dispose()
                     Icon = Nothing
                 Next
-                Cls_NetWorkIcon = Nothing
+                Cls_MyComputerIcon = Nothing
             End If
 
         Catch ex As Exception

@@ -210,7 +210,9 @@ Friend Class ServerName
                                     ' Both ERROR_MORE_DATA and NO_ERROR carry entries; any other
                                     ' result, including ERROR_NO_MORE_ITEMS, ends the loop.
                                     ' EntriesRead is not reset, so later calls ask for at most the
-                                    ' number the previous call returned.
+                                    ' number the previous call returned. The block grows to the
+                                    ' size a call reported as needed before the next call.
+                                    iptr = Marshal.ReAllocHGlobal(iptr, New IntPtr(BufferSize))
                                     Select Case WNetEnumResource(handle, EntriesRead, iptr, BufferSize)
                                         Case Err.ERROR_MORE_DATA, Err.NO_ERROR
                                         Case Else
@@ -300,7 +302,9 @@ Friend Class ServerName
                         Catch ex As Exception
                         Finally
                             ' Runs only after every recursive call for this level has returned, so
-                            ' child enumerations never read freed memory.
+                            ' child enumerations never read freed memory. This node opened, so a
+                            ' 1208 left by a descendant does not make the caller retry it.
+                            BlnCls_WNetOpenEnumErr1208 = False
                             If (iptr <> IntPtr.Zero) Then
                                 Marshal.FreeHGlobal(iptr)
                                 iptr = IntPtr.Zero
@@ -320,7 +324,8 @@ Friend Class ServerName
                         Try
                             Lo_iptr1 = Marshal.AllocHGlobal(Lo_iptrSize)
                             Lo_iptr2 = Marshal.AllocHGlobal(Lo_iptrSize)
-                            Dim IntLo_Result As Integer = WNetGetLastError(IntLo_Error, Lo_iptr1, Lo_iptrSize, Lo_iptr2, Lo_iptrSize)
+                            ' The sizes are counted in characters.
+                            Dim IntLo_Result As Integer = WNetGetLastError(IntLo_Error, Lo_iptr1, Lo_iptrSize \ Marshal.SystemDefaultCharSize, Lo_iptr2, Lo_iptrSize \ Marshal.SystemDefaultCharSize)
                             Dim StrLo_ErrorMessage As String = Marshal.PtrToStringAuto(Lo_iptr1)
                             Dim StrLo_Provider As String = Marshal.PtrToStringAuto(Lo_iptr2)
 

@@ -25,6 +25,7 @@ Public Class FileFolderTests
             Cls_Reader.File = StrLoc_Link
             Assert.Equal(StrLoc_Link, Cls_Reader.File)
             Assert.Equal(StrLoc_Target, Cls_Reader.FullPath())
+            Assert.Equal("Tool", Cls_Reader.Name())
         End Using
     End Sub
 
