@@ -185,21 +185,20 @@ Friend Class ServerName
                                          Optional ByVal IntVal_Usage As ResourceUsage = ResourceUsage.Container, _
                                          Optional ByVal BlnVal_Retry As Boolean = False) As cNetResource()
         Dim IntLo_Error As Integer
-        Dim StrcLo_NetResource_IntPtr As NetResource_IntPtr
         Dim BlnLo_End As Boolean = False
 
         Try
             Do
                 Dim BufferSize As Integer = 2000
                 Dim EntriesRead As Integer = -1
-                Dim hEnum As Integer = 0
+                Dim IntLo_Status As Integer = 0
                 Dim handle As IntPtr = IntPtr.Zero
 
                 ' For child levels StrcVal_NetResource still points into the parent's buffer, so
                 ' this recursion must finish before the parent frees or refills that buffer.
-                hEnum = WNetOpenEnum(IntVal_Scope, ResourceType.Any, 0, StrcVal_NetResource, handle)
+                IntLo_Status = WNetOpenEnum(IntVal_Scope, ResourceType.Any, 0, StrcVal_NetResource, handle)
 
-                Select Case hEnum
+                Select Case IntLo_Status
                     Case Err.NO_ERROR
                         Dim iptr As IntPtr = IntPtr.Zero
 
@@ -311,7 +310,7 @@ Friend Class ServerName
                             End If
 
                             If (handle <> IntPtr.Zero) Then
-                                hEnum = WNetCloseEnum(handle)
+                                IntLo_Status = WNetCloseEnum(handle)
                                 handle = IntPtr.Zero
                             End If
                         End Try
