@@ -412,7 +412,7 @@ Public Class FileFolder
                                         Else
                                             ' The list is rebuilt at the reduced size, so Count
                                             ' and the valid index range 0 to Count - 1 shrink
-                                            ' together. In the example above, Count becomes 3.
+                                            ' together.
                                             ReDim FolderList(IntLoop_Count - 1)
                                             For IntLoop_Index = 0 To (IntLoop_Count - 1)
                                                 FolderList(IntLoop_Index) = FolderListWork(IntLoop_Index)
@@ -681,7 +681,7 @@ Public Class FileFolder
             Public dwAttributes As Integer
             <System.Runtime.InteropServices.MarshalAs( _
                 System.Runtime.InteropServices.UnmanagedType.ByValTStr, _
-                SizeConst:=260)> _
+                SizeConst:=MAX_PATH)> _
             Public szDisplayName As String
             <System.Runtime.InteropServices.MarshalAs( _
                  System.Runtime.InteropServices.UnmanagedType.ByValTStr, _
@@ -995,10 +995,8 @@ Public Class FileFolder
                 Try
                     Dim StrWork As String = ""
                     Dim pidl As IntPtr
-                    Dim BlnResult As Boolean
                     Dim IntResult As Integer
 
-                    BlnResult = False
                     Dim shfi As New SHFILEINFO()
 
                     IntResult = SHGetSpecialFolderLocation(GetDesktopWindow(), _
@@ -1075,7 +1073,6 @@ Public Class FileFolder
 
                 Try
 
-                    Dim BlnResult As Boolean = False
                     Dim pidl As IntPtr
                     Dim IntResult As Integer
                     Dim shfi As New SHFILEINFO()
@@ -1177,7 +1174,6 @@ Public Class FileFolder
             Get
                 Try
 
-                    Dim BlnResult As Boolean = False
                     Dim shfi As New SHFILEINFO()
                     Dim pidl As IntPtr
                     Dim IntResult As Integer
@@ -1284,8 +1280,6 @@ Public Class FileFolder
             Get
 
                 Try
-
-                    Dim BlnResult As Boolean = False
 
                         Dim hImgSmall As IntPtr   'the handle to the system image list
                         Dim shfi As SHFILEINFO
@@ -1482,7 +1476,7 @@ Public Class FileFolder
         Private Structure SPFOLDERNAME
             <System.Runtime.InteropServices.MarshalAs( _
                 System.Runtime.InteropServices.UnmanagedType.ByValTStr, _
-                SizeConst:=260)> _
+                SizeConst:=MAX_PATH)> _
             Public szFolderName As String
         End Structure
 
