@@ -246,7 +246,6 @@ Module Mdl_Sort
         ' Sorts F_Info by Str_FolderName with the same partition as SortString_Sub. A Nothing name
         ' throws on ToString and stops that recursion level.
         Dim StrFile As Mdl_FileFolder.TREEVIEW_SELECT_FILE_INFO
-        Dim StrLoc_Buf As String = ""
         Dim IntLoc_Pivot As Integer
         Dim IntLoc_I As Integer
         Dim IntLoc_J As Integer
@@ -634,7 +633,6 @@ Module Mdl_Sort
 
         ' Sorts Application_Info by Str_FolderName, comparing case-sensitively.
         Dim StrFile As Mdl_FileFolder.LISTVIEW_SELECT_APPLICATION_FILE_INFO
-        Dim StrLoc_Buf As String = ""
         Dim IntLoc_Pivot As Integer
         Dim IntLoc_I As Integer
         Dim IntLoc_J As Integer
